@@ -99,6 +99,7 @@ Public Class EventsManager
                         ' Hashtable.Add throws on a repeated ControllerID, which aborts the
                         ' whole constructor.
                         _Controllers.Add(ctrlID, myObject)
+                        If TypeOf myObject Is IController Then CType(myObject, IController).OnInit(New ControllerArgs)
                     End If
                 End If
             Next

@@ -2,12 +2,13 @@ Public Class ExceptionManager
     ''' <summary>
     ''' Every catch block in this library calls this before rethrowing.
     ''' </summary>
-    Public Shared Sub Publish(ByVal ex As Exception)
+    Public Shared Function Publish(ByVal ex As Exception) As Boolean
         Try
-
+            EventLog.WriteEntry("Customizable Forms", ex.ToString)
+            Return True
         Catch ex1 As Exception
-
+            Return False
         End Try
 
-    End Sub
+    End Function
 End Class

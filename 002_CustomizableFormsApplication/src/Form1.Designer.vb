@@ -13,6 +13,9 @@ Partial Public Class Form1
         MyBase.Dispose(disposing)
     End Sub
 
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
     Friend WithEvents Button1 As System.Windows.Forms.Button
 
     'NOTE: The following procedure is required by the Windows Form Designer
