@@ -16,7 +16,7 @@ Public Class AddFormcontrolMapping
 
     End Sub
 
-    Private _Form As Form.ControlCollection
+    Private _Form As Control.ControlCollection
     ''' <summary>
     ''' Must contain ControllerID as its first column, plus TypeName and AssemblyPath.
     ''' </summary>
@@ -42,11 +42,11 @@ Public Class AddFormcontrolMapping
         End Set
     End Property
 
-    Public Property ControlCol() As Form.ControlCollection
+    Public Property ControlCol() As Control.ControlCollection
         Get
             Return _Form
         End Get
-        Set(ByVal Value As Form.ControlCollection)
+        Set(ByVal Value As Control.ControlCollection)
             _Form = Value
         End Set
     End Property

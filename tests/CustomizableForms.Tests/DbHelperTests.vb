@@ -86,14 +86,36 @@ Public Class DbHelperTests
         Assert.Empty(db.GetControlEventDetails(New Guid(formId), FormName).Tables(0).Rows)
     End Sub
 
+    ' The wired form's controller, stored afresh as the configurator stores it.
+    Private Const WiredId As String = "c3d1a2b4-5e6f-4a7b-8c9d-0e1f2a3b4c5d"
+    Private ReadOnly wiredControllerId As New Guid("d4e2b3c5-6f70-4b8c-9dae-1f2a3b4c5d6e")
+
+    Private Sub StoreWiredController()
+        db.DeleteController(wiredControllerId)
+        db.RegisterForm(WiredId, GetType(WiredForm).FullName, assemblyPath)
+        db.AddController(WiredId, wiredControllerId, assemblyPath, GetType(WiredController).FullName)
+    End Sub
+
+    <Fact>
+    Public Sub TheMappingDialogOffersTheMethodsThatFitTheChosenEvent()
+        StoreWiredController()
+        Using form As New WiredForm(), dialog As New AddFormcontrolMapping
+            dialog.ControlCol = form.Controls
+            dialog.Controller = db.GetControllers(WiredId)
+            dialog.Show()
+            Dim events As ComboBox = dialog.Controls.Find("cboEvents", True)(0)
+            Dim delegates As ComboBox = dialog.Controls.Find("cboDelegates", True)(0)
+            events.SelectedIndex = events.FindStringExact("Click")
+            Assert.Equal({"Go"}, delegates.Items.Cast(Of String)())
+            events.SelectedIndex = events.FindStringExact("KeyDown")
+            Assert.Empty(delegates.Items)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub OnInitWiresAMappedClickToTheControllerMethod()
-        Dim wiredId As String = "c3d1a2b4-5e6f-4a7b-8c9d-0e1f2a3b4c5d", wiredName As String = GetType(WiredForm).FullName
-        Dim controllerId As New Guid("d4e2b3c5-6f70-4b8c-9dae-1f2a3b4c5d6e")
-        db.DeleteController(controllerId)
-        db.RegisterForm(wiredId, wiredName, assemblyPath)
-        db.AddController(wiredId, controllerId, assemblyPath, GetType(WiredController).FullName)
-        MapEvent(wiredId, wiredName, controllerId, "btnGo", "Go")
+        StoreWiredController()
+        MapEvent(WiredId, GetType(WiredForm).FullName, wiredControllerId, "btnGo", "Go")
         Dim initialized As Integer = WiredController.Initialized, clicked As Integer = WiredController.Clicked
         Using form As New WiredForm()
             Assert.Equal(initialized + 1, WiredController.Initialized)
