@@ -212,7 +212,7 @@ Module SqlServer
             Using reader As NpgsqlDataReader = command.ExecuteReader()
                 Do
                     If reader.FieldCount > 0 AndAlso reader.GetDataTypeName(0) <> "void" Then
-                        WriteResult(w, reader)
+                        WriteResult(w, reader, doneToken)
                     End If
                 Loop While reader.NextResult()
                 reader.Close()
@@ -227,7 +227,7 @@ Module SqlServer
     End Sub
 
     ' COLMETADATA, then a ROW each: uuid as uniqueidentifier, all else as nvarchar(max) text.
-    Sub WriteResult(ByVal w As BinaryWriter, ByVal reader As NpgsqlDataReader)
+    Sub WriteResult(ByVal w As BinaryWriter, ByVal reader As NpgsqlDataReader, ByVal doneToken As Byte)
         w.Write(CByte(&H81)) : w.Write(CUShort(reader.FieldCount))
         For i As Integer = 0 To reader.FieldCount - 1
             w.Write(0) : w.Write(CUShort(1))
@@ -256,7 +256,7 @@ Module SqlServer
             Next
             rows += 1
         End While
-        Done(w, &HFD, &H11, rows)
+        Done(w, doneToken, &H11, rows)
     End Sub
 
     Sub Done(ByVal w As BinaryWriter, ByVal token As Byte, ByVal status As Integer, ByVal count As Long)
