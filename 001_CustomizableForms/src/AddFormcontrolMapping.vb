@@ -218,6 +218,7 @@ Public Class AddFormcontrolMapping
     Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAdd.Click
 
         Try
+            If cboDelegates.SelectedItem Is Nothing Then Exit Sub
             Dim dh As New DbHelper
             ' Index 0 is the Name column, so the control is registered by name.
             Dim dsMap As DataSet = dh.RegisterFormControl(_FormID, cboControls.SelectedItem(0), _FormName)

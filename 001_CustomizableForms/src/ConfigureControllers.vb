@@ -35,19 +35,20 @@ Partial Public Class ConfigureControllers
             End If
         Catch ex As Exception
             ExceptionManager.Publish(ex)
-            Throw ex
+            MsgBox(ex.ToString)
         End Try
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Try
+            If cboForms.SelectedItem Is Nothing Then Exit Sub
             Dim objDbHelper As DbHelper = New DbHelper
             ' SelectedValue must be a Guid from the ID column, and SelectedItem(1) reads the
             ' second column of the bound row, so column order from GetControllers matters.
             objDbHelper.AddController(Me.FormID, CType(Me.cboForms.SelectedValue, Guid), Me.txtAssembly.Text, cboForms.SelectedItem(1).ToString())
         Catch ex As Exception
             ExceptionManager.Publish(ex)
-            Throw ex
+            MsgBox(ex.ToString)
         End Try
     End Sub
 End Class

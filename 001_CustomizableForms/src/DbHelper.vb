@@ -48,11 +48,11 @@ Public Class DbHelper
     ''' mapping is added on every call, in the same transaction.
     ''' </summary>
     Public Function AddController(ByVal FormID As String, ByVal ControllerID As Guid, ByVal AssemblyPath As String, ByVal TypeName As String) As Boolean
-        Dim sqlTran As SqlTransaction
+        Dim sqlTran As SqlTransaction, objConnection As SqlClient.SqlConnection
         Try
             Dim objSQL As String = "select * from ControllerMaster where controllerID='" & ControllerID.ToString & "'"
 
-            Dim objConnection As New SqlClient.SqlConnection(_ConnectionString)
+            objConnection = New SqlClient.SqlConnection(_ConnectionString)
             objConnection.Open()
             sqlTran = objConnection.BeginTransaction
             ' This existence check opens its own connection and does not run inside sqlTran.
@@ -71,11 +71,14 @@ Public Class DbHelper
             ' controller for another form adds just the mapping.
             SqlHelper.ExecuteNonQuery(sqlTran, "proc_InsertFormControllerMapping", New Object() {New Guid(FormID), ControllerID})
             sqlTran.Commit()
+            Return True
         Catch ex As Exception
             ExceptionManager.Publish(ex)
-            sqlTran.Rollback()
+            If Not sqlTran Is Nothing Then sqlTran.Rollback()
             Throw ex
 
+        Finally
+            If Not objConnection Is Nothing Then objConnection.Close()
         End Try
     End Function
     ''' <summary>

@@ -50,7 +50,7 @@ Public Class EventsManager
                         If _Controllers.ContainsKey(myControllerID) Then
                             Dim myController As Object = _Controllers(myControllerID)
                             If Not myController Is Nothing Then
-                                Dim myEventHandler As Type = ctrl.GetType.GetEvent(myEvent).EventHandlerType 'get the type ofthe event handler
+                                Dim myEventHandler As Type = ctrl.GetType.GetEvent(myEvent)?.EventHandlerType 'get the type ofthe event handler
                                 If Not myEventHandler Is Nothing Then
                                     ' The subroutine must be an instance method on the
                                     ' controller with exactly this name and a signature that

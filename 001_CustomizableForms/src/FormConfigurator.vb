@@ -83,9 +83,7 @@ Public Class FormConfigurator
 
         Catch ex As Exception
             ExceptionManager.Publish(ex)
-            ' Publishes and rethrows instead of showing a message box, so the exception leaves
-            ' this handler.
-            Throw ex
+            MsgBox(ex.ToString)
         End Try
     End Sub
 
@@ -93,6 +91,7 @@ Public Class FormConfigurator
         Try
             Me.lvwControllers.Items.Clear()
             Me.lvwEvents.Items.Clear()
+            If Me.cboForms.SelectedItem Is Nothing Then Exit Sub
             ' Reads the selected row by position, not by column name. Index 0 is taken as the form
             ' ID and index 1 as the form's type name, so the column order of the table from
             ' GetTypes must stay fixed. The ID is later parsed with New Guid, so it must be a GUID
@@ -128,7 +127,7 @@ Public Class FormConfigurator
 
         Catch ex As Exception
             ExceptionManager.Publish(ex)
-            Throw ex
+            MsgBox(ex.ToString)
         End Try
     End Sub
 
@@ -210,6 +209,7 @@ Public Class FormConfigurator
                     _ConfigureControls.FormName = cboForms.SelectedItem(1).ToString
                     ' The dialog is modal, so the reload below runs only after it closes.
                     _ConfigureControls.ShowDialog()
+                    Form.Dispose()
                 End If
 
                 ' On Successful Addition of Entry we will show them on Listview' 

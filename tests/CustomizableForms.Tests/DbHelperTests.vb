@@ -17,6 +17,10 @@ Public Class DbHelperTests
         Return SqlHelper.ExecuteDataset(Configuration.ConfigurationManager.AppSettings("ConnectionString"), CommandType.Text, sql).Tables(0).Rows.Count
     End Function
 
+    Friend Shared Sub PointAt(ByVal db As DbHelper, ByVal connectionString As String)
+        GetType(DbHelper).GetField("_ConnectionString", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(db, connectionString)
+    End Sub
+
     ' What AddFormcontrolMapping's Add does, then the Events Mapping list it leaves.
     Private Function MapEvent(ByVal formId As String, ByVal formName As String, ByVal controllerId As Guid, ByVal control As String, ByVal method As String) As DataRow()
         Dim dsMap As DataSet = db.RegisterFormControl(New Guid(formId), control, formName)
@@ -60,7 +64,11 @@ Public Class DbHelperTests
     <Fact>
     Public Sub AFailingAddControllerRollsBack()
         Dim controllerId As Guid = Guid.NewGuid()
-        Assert.Throws(Of FormatException)(Function() db.AddController("not a guid", controllerId, assemblyPath, "Tests.SomeController"))
+        ' More failures than a pool of two connections could take if one were left open.
+        PointAt(db, Configuration.ConfigurationManager.AppSettings("ConnectionString") & ";Max Pool Size=2")
+        For i As Integer = 0 To 2
+            Assert.Throws(Of FormatException)(Function() db.AddController("not a guid", controllerId, assemblyPath, "Tests.SomeController"))
+        Next
         Assert.Equal(0, Count("ControllerMaster", "ControllerID", controllerId))
     End Sub
 
@@ -99,7 +107,8 @@ Public Class DbHelperTests
     <Fact>
     Public Sub TheMappingDialogOffersTheMethodsThatFitTheChosenEvent()
         StoreWiredController()
-        Using form As New WiredForm(), dialog As New AddFormcontrolMapping
+        Dim mappedFormId As Guid = Guid.NewGuid()
+        Using form As New WiredForm(), dialog As New AddFormcontrolMapping With {.FormID = mappedFormId, .FormName = FormName}
             dialog.ControlCol = form.Controls
             dialog.Controller = db.GetControllers(WiredId)
             dialog.Show()
@@ -107,6 +116,9 @@ Public Class DbHelperTests
             Dim delegates As ComboBox = dialog.Controls.Find("cboDelegates", True)(0)
             events.SelectedIndex = events.FindStringExact("Click")
             Assert.Equal({"Go"}, delegates.Items.Cast(Of String)())
+            ' Add before a method is chosen stores nothing and shows nothing.
+            Assert.Empty(ScreenTests.ClosingDialogs(Sub() ScreenTests.Click(dialog, "btnAdd")))
+            Assert.Equal(0, Count("FormControlMapping", "FormID", mappedFormId))
             events.SelectedIndex = events.FindStringExact("KeyDown")
             Assert.Empty(delegates.Items)
         End Using
