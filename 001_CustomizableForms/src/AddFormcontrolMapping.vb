@@ -16,7 +16,7 @@ Public Class AddFormcontrolMapping
 
     End Sub
 
-    Private _Form As Control.ControlCollection
+    Private _ControlCol As Control.ControlCollection
     ''' <summary>
     ''' Must contain ControllerID as its first column, plus TypeName and AssemblyPath.
     ''' </summary>
@@ -44,10 +44,10 @@ Public Class AddFormcontrolMapping
 
     Public Property ControlCol() As Control.ControlCollection
         Get
-            Return _Form
+            Return _ControlCol
         End Get
         Set(ByVal Value As Control.ControlCollection)
-            _Form = Value
+            _ControlCol = Value
         End Set
     End Property
 
@@ -70,7 +70,7 @@ Public Class AddFormcontrolMapping
             Dim c As Control
             ' Only the direct children in the collection are listed. Controls nested inside
             ' containers are not.
-            For Each c In _Form
+            For Each c In _ControlCol
                 Dim dr As DataRow
                 dr = dtcon.NewRow
                 dr(0) = c.Name
@@ -84,7 +84,7 @@ Public Class AddFormcontrolMapping
             cboControllers.DisplayMember = "TypeName"
             cboControllers.ValueMember = "ControllerID"
         Catch ex As Exception
-            Dim fw As Boolean = ExceptionManager.Publish(ex)
+            ExceptionManager.Publish(ex)
             MsgBox(ex.ToString)
 
         End Try
@@ -95,49 +95,46 @@ Public Class AddFormcontrolMapping
     ''' Accepts a method only if its parameter list matches the event delegate's Invoke exactly.
     ''' Return types are not compared.
     ''' </summary>
-    Private Function ValidateEvents(ByVal mth As MethodInfo, ByVal EinFO As EventInfo) As Boolean
-        Dim MinFO As MethodInfo
-        Dim Var_I As Integer
+    Private Function ValidateEvents(ByVal mth As MethodInfo, ByVal evt As EventInfo) As Boolean
+        Dim invokeMethod As MethodInfo
+        Dim i As Integer
         Dim Pars1() As ParameterInfo
         Dim Pars2() As ParameterInfo
-        Dim DeleType As Type
-        Dim Event_E As EventInfo
-        Dim IsTrue As Boolean = False
+        Dim delegateType As Type
+        Dim isValid As Boolean = False
         Try
-            'Criando um evento.
-            Event_E = EinFO
             'Retornando o tipo de evento.
-            DeleType = Event_E.EventHandlerType
+            delegateType = evt.EventHandlerType
             'Retornando o método do evento Invoke.
-            MinFO = DeleType.GetMethod("Invoke")
+            invokeMethod = delegateType.GetMethod("Invoke")
             'Atribuindo na variável Pars1, os pametros do método.
-            Pars1 = MinFO.GetParameters()
+            Pars1 = invokeMethod.GetParameters()
             'Atribuindo na variável Pars2, os pametros do método.
             Pars2 = mth.GetParameters()
             'Caso os pametros sejam iguais.
             If Pars1.Length = Pars2.Length Then
                 'Caso o método não requer parametros.
                 If Pars1.Length = 0 And Pars2.Length = 0 Then
-                    IsTrue = True
+                    isValid = True
                 End If
 
                 ' Types are compared by identity, so (sender As Object, e As EventArgs) matches
                 ' Click, but a method taking EventArgs is rejected for an event whose delegate
                 ' passes MouseEventArgs.
-                For Var_I = 0 To Pars1.Length - 1
-                    IsTrue = True
-                    If Pars1(Var_I).ParameterType IsNot _
-                        Pars2(Var_I).ParameterType Then
-                        IsTrue = False
+                For i = 0 To Pars1.Length - 1
+                    isValid = True
+                    If Pars1(i).ParameterType IsNot _
+                        Pars2(i).ParameterType Then
+                        isValid = False
                         Exit For
                     End If
                 Next
             End If
 
 
-            Return IsTrue
+            Return isValid
         Catch ex As Exception
-            Dim fw As Boolean = ExceptionManager.Publish(ex)
+            ExceptionManager.Publish(ex)
             Throw ex
         End Try
     End Function
@@ -150,14 +147,14 @@ Public Class AddFormcontrolMapping
                 Dim dt As New DataTable
                 dt.Columns.Add("EventName")
                 dt.Columns.Add("Instance", GetType(Object))
-                Dim contract As EventInfo
+                Dim evt As EventInfo
                 ' Index 1 is the Instance column, so the events listed are those of the control's
                 ' runtime type.
                 ctlType = cboControls.SelectedItem(1).GetType
-                For Each contract In ctlType.GetEvents
+                For Each evt In ctlType.GetEvents
                     Dim dr As DataRow = dt.NewRow
-                    dr(0) = contract.Name
-                    dr(1) = contract
+                    dr(0) = evt.Name
+                    dr(1) = evt
                     dt.Rows.Add(dr)
                 Next
                 cboEvents.DataSource = Nothing
@@ -170,10 +167,10 @@ Public Class AddFormcontrolMapping
 
 
             Catch ex As Exception
-                Dim fw As Boolean = ExceptionManager.Publish(ex)
+                ExceptionManager.Publish(ex)
             End Try
         Catch ex As Exception
-            Dim fw As Boolean = ExceptionManager.Publish(ex)
+            ExceptionManager.Publish(ex)
             MsgBox(ex.ToString)
         End Try
 
@@ -191,14 +188,14 @@ Public Class AddFormcontrolMapping
                 ' When no row or several rows match, the method list stays empty.
                 If drs.Length = 1 Then
                     Dim assemblyPath As String = CType(drs(0)("AssemblyPath"), String)
-                    Dim Assembly As Assembly = Assembly.LoadFrom(assemblyPath)
-                    If Not Assembly Is Nothing Then
-                        Dim datatype As Type = Assembly.GetType(CType(drs(0)("TypeName"), String))
-                        If Not datatype Is Nothing Then
+                    Dim controllerAssembly As Assembly = Assembly.LoadFrom(assemblyPath)
+                    If Not controllerAssembly Is Nothing Then
+                        Dim controllerType As Type = controllerAssembly.GetType(CType(drs(0)("TypeName"), String))
+                        If Not controllerType Is Nothing Then
                             Dim methods As MethodInfo()
                             ' These are the public instance and static methods, including
                             ' inherited ones.
-                            methods = datatype.GetMethods()
+                            methods = controllerType.GetMethods()
                             If Not methods Is Nothing Then
                                 Dim Mth As MethodInfo
                                 For Each Mth In methods
@@ -211,7 +208,7 @@ Public Class AddFormcontrolMapping
                 End If
             End If
         Catch ex As Exception
-            Dim fw As Boolean = ExceptionManager.Publish(ex)
+            ExceptionManager.Publish(ex)
         End Try
     End Sub
 
@@ -227,11 +224,11 @@ Public Class AddFormcontrolMapping
             ' further is saved and no message is shown.
             If dsDele.Tables(0).Rows.Count() = 1 And dsMap.Tables(0).Rows.Count = 1 Then
                 Dim ConsubMapID As Guid = CType(dsDele.Tables(0).Rows(0)("ConSubMapID"), Guid)
-                Dim FormControlMapplingID As Guid = CType(dsMap.Tables(0).Rows(0)("FormControlMappingID"), Guid)
-                dh.RegisterEvents(FormControlMapplingID, ConsubMapID, cboEvents.SelectedItem(0))
+                Dim FormControlMappingID As Guid = CType(dsMap.Tables(0).Rows(0)("FormControlMappingID"), Guid)
+                dh.RegisterEvents(FormControlMappingID, ConsubMapID, cboEvents.SelectedItem(0))
             End If
         Catch ex As Exception
-            Dim fw As Boolean = ExceptionManager.Publish(ex)
+            ExceptionManager.Publish(ex)
             MsgBox(ex.ToString)
         End Try
 
@@ -242,7 +239,7 @@ Public Class AddFormcontrolMapping
             cboDelegates.Items.Clear()
             cboControllers_SelectedIndexChanged(sender, e)
         Catch ex As Exception
-            Dim fw As Boolean = ExceptionManager.Publish(ex)
+            ExceptionManager.Publish(ex)
             MsgBox(ex.ToString)
         End Try
 
