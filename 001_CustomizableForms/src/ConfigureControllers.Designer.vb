@@ -21,8 +21,8 @@ Partial Public Class ConfigureControllers
         Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog
         Me.pnlAssemblyDetails = New System.Windows.Forms.Panel
         Me.btnOK = New System.Windows.Forms.Button
-        Me.cboForms = New System.Windows.Forms.ComboBox
-        Me.lblFormName = New System.Windows.Forms.Label
+        Me.cboControllers = New System.Windows.Forms.ComboBox
+        Me.lblControllerName = New System.Windows.Forms.Label
         Me.btnAssemblyPicker = New System.Windows.Forms.Button
         Me.txtAssembly = New System.Windows.Forms.TextBox
         Me.Label1 = New System.Windows.Forms.Label
@@ -33,8 +33,8 @@ Partial Public Class ConfigureControllers
         '
         Me.pnlAssemblyDetails.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.pnlAssemblyDetails.Controls.Add(Me.btnOK)
-        Me.pnlAssemblyDetails.Controls.Add(Me.cboForms)
-        Me.pnlAssemblyDetails.Controls.Add(Me.lblFormName)
+        Me.pnlAssemblyDetails.Controls.Add(Me.cboControllers)
+        Me.pnlAssemblyDetails.Controls.Add(Me.lblControllerName)
         Me.pnlAssemblyDetails.Controls.Add(Me.btnAssemblyPicker)
         Me.pnlAssemblyDetails.Controls.Add(Me.txtAssembly)
         Me.pnlAssemblyDetails.Controls.Add(Me.Label1)
@@ -51,21 +51,21 @@ Partial Public Class ConfigureControllers
         Me.btnOK.TabIndex = 5
         Me.btnOK.Text = "Add Controller"
         '
-        'cboForms
+        'cboControllers
         '
-        Me.cboForms.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cboForms.Location = New System.Drawing.Point(232, 56)
-        Me.cboForms.Name = "cboForms"
-        Me.cboForms.Size = New System.Drawing.Size(256, 21)
-        Me.cboForms.TabIndex = 4
+        Me.cboControllers.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboControllers.Location = New System.Drawing.Point(232, 56)
+        Me.cboControllers.Name = "cboControllers"
+        Me.cboControllers.Size = New System.Drawing.Size(256, 21)
+        Me.cboControllers.TabIndex = 4
         '
-        'lblFormName
+        'lblControllerName
         '
-        Me.lblFormName.Location = New System.Drawing.Point(24, 56)
-        Me.lblFormName.Name = "lblFormName"
-        Me.lblFormName.Size = New System.Drawing.Size(144, 24)
-        Me.lblFormName.TabIndex = 3
-        Me.lblFormName.Text = "Controller Name"
+        Me.lblControllerName.Location = New System.Drawing.Point(24, 56)
+        Me.lblControllerName.Name = "lblControllerName"
+        Me.lblControllerName.Size = New System.Drawing.Size(144, 24)
+        Me.lblControllerName.TabIndex = 3
+        Me.lblControllerName.Text = "Controller Name"
         '
         'btnAssemblyPicker
         '
@@ -107,8 +107,8 @@ Partial Public Class ConfigureControllers
 
     Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
     Friend WithEvents pnlAssemblyDetails As System.Windows.Forms.Panel
-    Friend WithEvents cboForms As System.Windows.Forms.ComboBox
-    Friend WithEvents lblFormName As System.Windows.Forms.Label
+    Friend WithEvents cboControllers As System.Windows.Forms.ComboBox
+    Friend WithEvents lblControllerName As System.Windows.Forms.Label
     Friend WithEvents btnAssemblyPicker As System.Windows.Forms.Button
     Friend WithEvents txtAssembly As System.Windows.Forms.TextBox
     Friend WithEvents Label1 As System.Windows.Forms.Label

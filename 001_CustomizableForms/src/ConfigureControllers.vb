@@ -18,7 +18,7 @@ Partial Public Class ConfigureControllers
     Public FormID As String
     Dim _ReflectionHelper As ReflectionHelper = New ReflectionHelper
 
-    Private Sub btnAssemblyPicker_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAssemblyPicker.Click
+    Private Sub btnAssemblyPicker_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAssemblyPicker.Click
         Try
             If OpenFileDialog1.ShowDialog = DialogResult.OK Then
                 Dim myAssemblyPath As String = Me.OpenFileDialog1.FileName
@@ -27,10 +27,10 @@ Partial Public Class ConfigureControllers
                 ' gets saved.
                 Me.txtAssembly.Text = myAssemblyPath
                 If Not myAssembly Is Nothing Then
-                    Dim listOfForms As DataTable = _ReflectionHelper.GetControllers(myAssembly)
-                    Me.cboForms.DataSource = listOfForms
-                    Me.cboForms.DisplayMember = "TypeName"
-                    Me.cboForms.ValueMember = "ID"
+                    Dim listOfControllers As DataTable = _ReflectionHelper.GetControllers(myAssembly)
+                    Me.cboControllers.DataSource = listOfControllers
+                    Me.cboControllers.DisplayMember = "TypeName"
+                    Me.cboControllers.ValueMember = "ID"
                 End If
             End If
         Catch ex As Exception
@@ -41,11 +41,11 @@ Partial Public Class ConfigureControllers
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Try
-            If cboForms.SelectedItem Is Nothing Then Exit Sub
+            If cboControllers.SelectedItem Is Nothing Then Exit Sub
             Dim objDbHelper As DbHelper = New DbHelper
             ' SelectedValue must be a Guid from the ID column, and SelectedItem(1) reads the
             ' second column of the bound row, so column order from GetControllers matters.
-            objDbHelper.AddController(Me.FormID, CType(Me.cboForms.SelectedValue, Guid), Me.txtAssembly.Text, cboForms.SelectedItem(1).ToString())
+            objDbHelper.AddController(Me.FormID, CType(Me.cboControllers.SelectedValue, Guid), Me.txtAssembly.Text, cboControllers.SelectedItem(1).ToString())
         Catch ex As Exception
             ExceptionManager.Publish(ex)
             MsgBox(ex.ToString)
