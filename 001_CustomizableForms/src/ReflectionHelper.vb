@@ -4,11 +4,9 @@
 Public Class ReflectionHelper
     Public Function LoadAssembly(ByVal AssemblyPath As String) As Reflection.Assembly
         Try
-            Dim asm As System.Reflection.Assembly
             ' LoadFrom loads from a file path. A missing or invalid file raises an exception,
             ' which is published and rethrown.
-            asm = Reflection.Assembly.LoadFrom(AssemblyPath)
-            Return asm
+            Return Reflection.Assembly.LoadFrom(AssemblyPath)
         Catch ex As Exception
             ExceptionManager.Publish(ex)
             Throw ex
@@ -39,13 +37,11 @@ Public Class ReflectionHelper
                         Dim dr As DataRow
                         dr = Dt.NewRow()
 
-                        Dim FormID As FormIDAttribute
-                        FormID = Attribute.GetCustomAttribute(ObjType, GetType(FormIDAttribute))
+                        Dim myFormIDAttribute As FormIDAttribute
+                        myFormIDAttribute = Attribute.GetCustomAttribute(ObjType, GetType(FormIDAttribute))
 
-                        Dim CntID As Guid
                         ' A non-Guid FormID throws here, and no partial table is returned.
-                        CntID = New Guid(FormID.FormID)
-                        dr("ID") = CntID
+                        dr("ID") = New Guid(myFormIDAttribute.FormID)
                         dr("TypeName") = ObjType.FullName
                         Dt.Rows.Add(dr)
                     Else
@@ -81,12 +77,10 @@ Public Class ReflectionHelper
                         Dim dr As DataRow
                         dr = Dt.NewRow()
 
-                        Dim ControllerID As ControllerIDAttribute
-                        ControllerID = Attribute.GetCustomAttribute(ObjType, GetType(ControllerIDAttribute))
+                        Dim myControllerIDAttribute As ControllerIDAttribute
+                        myControllerIDAttribute = Attribute.GetCustomAttribute(ObjType, GetType(ControllerIDAttribute))
 
-                        Dim CntID As Guid
-                        CntID = New Guid(ControllerID.ControllerID)
-                        dr("ID") = CntID
+                        dr("ID") = New Guid(myControllerIDAttribute.ControllerID)
                         dr("TypeName") = ObjType.FullName
                         Dt.Rows.Add(dr)
                     Else
