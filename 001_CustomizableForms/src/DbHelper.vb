@@ -132,9 +132,9 @@ Public Class DbHelper
             Throw ex
         End Try
     End Function
-    Public Function GetControlEventDetails(ByVal FormID As Guid, ByVal FormNAme As String) As DataSet
+    Public Function GetControlEventDetails(ByVal FormID As Guid, ByVal FormName As String) As DataSet
         Try
-            Return SqlHelper.ExecuteDataset(_ConnectionString, "proc_GetEventDetails", FormID, FormNAme)
+            Return SqlHelper.ExecuteDataset(_ConnectionString, "proc_GetEventDetails", FormID, FormName)
         Catch ex As Exception
             ExceptionManager.Publish(ex)
             Throw ex

@@ -11,9 +11,9 @@ Public Class EventsManager
     Dim objDbHelper As DbHelper
 
 #Region "Constructor"
-    Public Sub New(ByVal FormID As String, ByVal FormName As String, ByVal ControllerSubroutineMapping As System.Windows.Forms.Control)
+    Public Sub New(ByVal FormID As String, ByVal FormName As String, ByVal Form As System.Windows.Forms.Control)
         Try
-            _Form = ControllerSubroutineMapping
+            _Form = Form
             ' Throws FormatException unless FormID is in a Guid format.
             _FormID = New Guid(FormID)
             _FormName = FormName
@@ -50,7 +50,7 @@ Public Class EventsManager
                         If _Controllers.ContainsKey(myControllerID) Then
                             Dim myController As Object = _Controllers(myControllerID)
                             If Not myController Is Nothing Then
-                                Dim myEventHandler As Type = ctrl.GetType.GetEvent(myEvent)?.EventHandlerType 'get the type ofthe event handler
+                                Dim myEventHandler As Type = ctrl.GetType.GetEvent(myEvent)?.EventHandlerType 'get the type of the event handler
                                 If Not myEventHandler Is Nothing Then
                                     ' The subroutine must be an instance method on the
                                     ' controller with exactly this name and a signature that

@@ -20,9 +20,7 @@ Public Class FormConfigurator
 
     Private Sub btnAssemblyPicker_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAssemblyPicker.Click
         Try
-            Dim dialogResult As DialogResult
-            dialogResult = OpenFileDialog1.ShowDialog
-            If dialogResult = dialogResult.OK Then
+            If OpenFileDialog1.ShowDialog = DialogResult.OK Then
                 Dim assembly1 As Assembly
                 Dim assemblyPath As String
                 assemblyPath = OpenFileDialog1.FileName
@@ -110,7 +108,7 @@ Public Class FormConfigurator
                 item.SubItems.Add(_Row("AssemblyPath").ToString)
                 lvwControllers.Items.Add(item)
             Next
-            ' Getting the mapping events stored in db for specified This instance of Windows surface' 
+            ' Getting the mapping events stored in db for specified Form' 
             _FormControlEvents = _DBHelper.GetControlEventDetails(New Guid(Me.FormID), cboForms.SelectedItem(1).ToString)
             Dim _EventRow As DataRow
             For Each _EventRow In _FormControlEvents.Tables(0).Rows
@@ -215,7 +213,7 @@ Public Class FormConfigurator
                 ' On Successful Addition of Entry we will show them on Listview' 
                 lvwEvents.Items.Clear()
 
-                ' Getting the mapping events stored in db for specified This instance of Windows surface' 
+                ' Getting the mapping events stored in db for specified Form' 
                 _FormControlEvents = _DBHelper.GetControlEventDetails(New Guid(Me.FormID), cboForms.SelectedItem(1).ToString)
                 Dim item As ListViewItem
                 Dim _Row As DataRow
@@ -255,7 +253,7 @@ Public Class FormConfigurator
             ' The list is rebuilt even when no mapping was selected or deleted.
             lvwEvents.Items.Clear()
 
-            ' Getting the mapping events stored in db for specified This instance of Windows surface' 
+            ' Getting the mapping events stored in db for specified Form' 
             _FormControlEvents = _DBHelper.GetControlEventDetails(New Guid(Me.FormID), cboForms.SelectedItem(1).ToString)
             Dim item As ListViewItem
             Dim _Row1 As DataRow
